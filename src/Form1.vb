@@ -32,6 +32,7 @@ Public Class Form1
         regKey = subKey
         Dim strFileExtension As String
         Dim arrSubKeys() As String = regKey.GetSubKeyNames() 'gets the subkey names as array of strings
+        regKey.Close()
 
         For Each strFileExtension In arrSubKeys
             ' Only names starting with "." are extensions. ProgID and other class keys are
@@ -65,9 +66,9 @@ Public Class Form1
             strHandler = ""
         End If
 
-        ' -1 means no listed extension starts with the typed text. Only then is the type treated
-        ' as unregistered.
-        If ComboBox1.FindString(ComboBox1.Text) = "-1" Then
+        ' -1 means no listed extension matches the typed text exactly. Only then is the type
+        ' treated as unregistered.
+        If ComboBox1.FindStringExact(ComboBox1.Text) = "-1" Then
             ' Choosing None for an unregistered type has nothing to remove, so it leaves silently.
             If strHandler = "" Then
                 Exit Sub

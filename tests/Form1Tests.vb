@@ -153,6 +153,13 @@ Public Class Form1Tests
         form.ComboBox1.Text = "  "
         form.Button1.PerformClick()
         Assert.Equal(2, messages.Count)
+
+        SelectType(".txt")
+        form.ComboBox1.Text = ".tx"
+        Apply(form.RadioButton2)
+        Assert.Equal(3, messages.Count)
+        Assert.Equal(Media, Handler(".tx"))
+        Assert.Equal(PlainText, Handler("txtfile"))
     End Sub
 
     <Fact>
