@@ -24,12 +24,10 @@ Public Class Form1
 
     Public Sub PopulateComboBox()
         ComboBox1.Items.Clear()
-        Dim regKey As Microsoft.Win32.RegistryKey
         ' The key is opened read-only under HKLM, so only machine-wide types are listed. Per-user
         ' types under HKCU are not.
-        Dim subKey As Microsoft.Win32.RegistryKey = HKLM.OpenSubKey("SOFTWARE\Classes", False)
+        Dim regKey As Microsoft.Win32.RegistryKey = HKLM.OpenSubKey("SOFTWARE\Classes", False)
 
-        regKey = subKey
         Dim strFileExtension As String
         Dim arrSubKeys() As String = regKey.GetSubKeyNames() 'gets the subkey names as array of strings
         regKey.Close()
@@ -68,7 +66,7 @@ Public Class Form1
 
         ' -1 means no listed extension matches the typed text exactly. Only then is the type
         ' treated as unregistered.
-        If ComboBox1.FindStringExact(ComboBox1.Text) = "-1" Then
+        If ComboBox1.FindStringExact(ComboBox1.Text) = -1 Then
             ' Choosing None for an unregistered type has nothing to remove, so it leaves silently.
             If strHandler = "" Then
                 Exit Sub
@@ -81,9 +79,9 @@ Public Class Form1
                     Catch ex1 As System.Security.SecurityException
                         MsgBox("Access is denied")
                     Catch ex2 As ArgumentException
-                        MsgBox(ex2.Message.ToString)
+                        MsgBox(ex2.Message)
                     Catch ex As Exception
-                        MsgBox(ex.Message.ToString)
+                        MsgBox(ex.Message)
                     Finally
                     End Try
                     ' The list is rebuilt so the new extension appears.
@@ -134,7 +132,7 @@ Public Class Form1
                 MsgBox("Access exception occurred")
             Catch ex3 As ArgumentException
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
             Finally
                 ' The registry is re-read even after an error, so the radio buttons show what is
                 ' actually stored.
