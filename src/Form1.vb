@@ -5,9 +5,9 @@ Public Class Form1
     Dim HKLM As Microsoft.Win32.RegistryKey
     Dim HKCR As Microsoft.Win32.RegistryKey
     Dim strProgID As String
-    Dim strLocation As Integer
+    Dim intLocation As Integer
     Dim IsAssociated As Boolean
-    'strLocation values => 
+    'intLocation values => 
     'HKLM\Software\Classes\File_Extension = 0
     'HKLM\Software\Classes\File_Extension\shellex = 1
     'HKLM\Software\Classes\ProgID  = 2
@@ -74,7 +74,7 @@ Public Class Form1
                 If MsgBox("The specified file type is not registered in your system. Do you want to add it?", MsgBoxStyle.YesNo, "PreviewConfig") = MsgBoxResult.Yes Then
                     Try
                         ' A new type gets its handler directly on the extension key, in lower
-                        ' case, which GetPreviewType later reports as strLocation 1.
+                        ' case, which GetPreviewType later reports as intLocation 1.
                         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & LCase(ComboBox1.Text) & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", strHandler, Microsoft.Win32.RegistryValueKind.String)
                     Catch ex1 As System.Security.SecurityException
                         MsgBox("Access is denied")
@@ -95,21 +95,21 @@ Public Class Form1
                 ' None deletes the handler subkey at the location GetPreviewType found. Location 0
                 ' has nothing to delete.
                 If strHandler = "" Then
-                    If strLocation = 1 Then
+                    If intLocation = 1 Then
                         My.Computer.Registry.LocalMachine.DeleteSubKey("Software\Classes\" & LCase(ComboBox1.Text) & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}")
-                    ElseIf strLocation = 2 Then
+                    ElseIf intLocation = 2 Then
                         My.Computer.Registry.LocalMachine.DeleteSubKey("Software\Classes\" & strProgID & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}")
-                    ElseIf strLocation = 0 Then
+                    ElseIf intLocation = 0 Then
                         MsgBox("No handlers were present. No changes made.")
                     End If
                 Else
-                    If strLocation = 1 Then
+                    If intLocation = 1 Then
                         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & LCase(ComboBox1.Text) & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", strHandler, Microsoft.Win32.RegistryValueKind.String)
 
-                    ElseIf strLocation = 0 Then
+                    ElseIf intLocation = 0 Then
                         If IsAssociated = True Then
                             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & strProgID & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", strHandler, Microsoft.Win32.RegistryValueKind.String)
-                            ' With strLocation 0 the extension normally has no handler subkey, so
+                            ' With intLocation 0 the extension normally has no handler subkey, so
                             ' DeleteSubKey throws ArgumentException after the ProgID value is
                             ' already written. The empty ArgumentException handler swallows it, so
                             ' the write still stands.
@@ -118,7 +118,7 @@ Public Class Form1
                             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & LCase(ComboBox1.Text) & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", strHandler, Microsoft.Win32.RegistryValueKind.String)
                         End If
 
-                    ElseIf strLocation = 2 Then
+                    ElseIf intLocation = 2 Then
                         ' The handler is set on the ProgID, and any copy on the extension key is
                         ' removed so only one location holds it.
                         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & strProgID & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", strHandler, Microsoft.Win32.RegistryValueKind.String)
@@ -162,14 +162,14 @@ Public Class Form1
         RadioButton4.Checked = False
         ' Reset first so a failed read leaves location 0 and no association, not the previous
         ' extension's state.
-        strLocation = 0
+        intLocation = 0
         TextBox1.Text = ""
         IsAssociated = False
 
         Dim readValue As String
 
         Try
-            'strLocation values => 
+            'intLocation values => 
             'HKLM\Software\Classes\File_Extension\ = 0
             'HKLM\Software\Classes\File_Extension\shellex\ = 1
             'HKLM\Software\Classes\ProgID = 2
@@ -180,25 +180,25 @@ Public Class Form1
                 ' Comparing a String to Nothing also matches "", so an empty default value counts
                 ' as no handler.
                 If readValue = Nothing Then
-                    strLocation = 0
+                    intLocation = 0
                 Else
-                    strLocation = 1
+                    intLocation = 1
                 End If
             Else
                 IsAssociated = True
                 ' The ProgID is checked before the extension, so when both hold a handler, the
-                ' ProgID one is shown and strLocation is 2.
+                ' ProgID one is shown and intLocation is 2.
                 readValue = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & strProgID & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", Nothing)
 
                 If readValue = Nothing Then
                     readValue = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Classes\" & ComboBox1.Text & "\shellex\{8895b1c6-b41f-4c1c-a562-0d564250836f}", "", Nothing)
                     If readValue = Nothing Then
-                        strLocation = 0
+                        intLocation = 0
                     Else
-                        strLocation = 1
+                        intLocation = 1
                     End If
                 Else
-                    strLocation = 2
+                    intLocation = 2
                 End If
             End If
         Catch ex1 As System.Security.SecurityException
@@ -262,10 +262,10 @@ Public Class Form1
         TextBox1.Text = "Preview Handler information:"
         TextBox1.Text = TextBox1.Text & vbCrLf & vbCrLf & "GUID        : " & strGUID & vbCrLf & "Description : " & strDescription & vbCrLf & "Module name : " & strModule & vbCrLf & "Localserver : " & strLocalServer
 
-        ' For strLocation 0 no note is added.
-        If strLocation = 1 Then
+        ' For intLocation 0 no note is added.
+        If intLocation = 1 Then
             TextBox1.Text = TextBox1.Text + vbCrLf + vbCrLf + "Note: Preview Handler is registered on the file extension (" + Trim(ComboBox1.Text) + ")"
-        ElseIf strLocation = 2 Then
+        ElseIf intLocation = 2 Then
             TextBox1.Text = TextBox1.Text + vbCrLf + vbCrLf + "Note: Preview Handler is registered on the ProgID (" + strProgID + ")"
         End If
 
